@@ -1,3 +1,5 @@
+<Assembly: System.Reflection.AssemblyVersion(InventorBuilder.VersionInfo.AssemblyVersion)>
+
 Namespace InventorBuilder
     ''' <summary>
     ''' Constant values for version info.
