@@ -104,6 +104,7 @@ Public Class ApprenticeUtil
             If oDoc.DocumentType <> DocumentTypeEnum.kDrawingDocumentObject Then
 
                 oDoc.Close()
+                oDoc = Nothing
                 CheckDrawing = CheckResult.eNotDrawingDocument
                 Exit Function
 
@@ -112,6 +113,7 @@ Public Class ApprenticeUtil
             ' A drawing that is not native Inventor opens read-only and is rejected here.
             If Not oDoc.IsModifiable Then   'not a native inventor file
                 oDoc.Close()
+                oDoc = Nothing
                 CheckDrawing = CheckResult.eNotModifiable
                 Exit Function
             End If
@@ -120,6 +122,7 @@ Public Class ApprenticeUtil
             ' Apprentice 29.0, but a file saved at 28.x returns eUnsupportedVersion.
             If oDoc.SoftwareVersionSaved.Major <> GetAppreticeVersionMajor() Then
                 oDoc.Close()
+                oDoc = Nothing
                 CheckDrawing = CheckResult.eUnsupportedVersion
                 Exit Function
             End If
@@ -127,11 +130,13 @@ Public Class ApprenticeUtil
         Catch
             If Not oDoc Is Nothing Then
                 oDoc.Close()
+                oDoc = Nothing
             End If
             CheckDrawing = CheckResult.eOpenFailed
             Exit Function
         Finally
-            ' Finally runs on every exit, including the Exit Function branches above.
+            ' Finally runs on every exit, including the Exit Function branches above, and closes the
+            ' document only when no branch has closed it.
             If Not oDoc Is Nothing Then
                 oDoc.Close()
             End If

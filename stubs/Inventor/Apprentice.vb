@@ -73,8 +73,12 @@ Namespace Inventor
             SoftwareVersionSaved = New SoftwareVersion(Saved)
         End Sub
 
-        ''' <summary>Nothing is held open, so a second call does no harm.</summary>
+        Private Closed As Boolean
+
+        ''' <summary>Releases the document, so a second call throws, as it does for a released one.</summary>
         Public Sub Close()
+            If Closed Then Throw New InvalidOperationException("The document is already closed.")
+            Closed = True
         End Sub
     End Class
 
