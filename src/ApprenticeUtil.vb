@@ -30,7 +30,7 @@ Public Class ApprenticeUtil
         If InvApprentice Is Nothing Then Exit Sub
         Try
             ' release reference to the Inventor Application objects
-            CType(InvApprentice, ApprenticeServer).Close()
+            InvApprentice.Close()
             InvApprentice = Nothing
             InvApprCreated = False
         Catch
@@ -42,7 +42,7 @@ Public Class ApprenticeUtil
 
         ' get the help manager
         Dim InvHelpManager As HelpManager
-        InvHelpManager = CType(InvApprentice, ApprenticeServer).HelpManager
+        InvHelpManager = InvApprentice.HelpManager
 
         If InvHelpManager Is Nothing Then Exit Sub
 
@@ -91,7 +91,7 @@ Public Class ApprenticeUtil
         Dim oDoc As ApprenticeServerDocument = Nothing
         ' If Open throws, oDoc stays Nothing, and the next block returns eOpenFailed.
         Try
-            oDoc = CType(InvApprentice, ApprenticeServer).Open(DrawingFile)
+            oDoc = InvApprentice.Open(DrawingFile)
             If oDoc Is Nothing Then
                 CheckDrawing = CheckResult.eOpenFailed
                 Exit Function
@@ -159,7 +159,7 @@ Public Class ApprenticeUtil
         ' Any other non-empty extension passes.
         If extension = ".dwg" Then
 
-            If Not CType(InvApprentice, ApprenticeServer).FileManager.IsInventorDWG(filePath) Then
+            If Not InvApprentice.FileManager.IsInventorDWG(filePath) Then
                 Return False
             End If
         End If
@@ -171,11 +171,11 @@ Public Class ApprenticeUtil
     ''' Needs an open session. CheckDrawing compares saved files against this value.
     ''' </summary>
     Public Function GetAppreticeVersionMajor() As Integer
-        GetAppreticeVersionMajor = CType(InvApprentice, ApprenticeServer).SoftwareVersion.Major
+        GetAppreticeVersionMajor = InvApprentice.SoftwareVersion.Major
     End Function
 
     Public Function GetAppreticeVersionMinor() As Integer
-        GetAppreticeVersionMinor = CType(InvApprentice, ApprenticeServer).SoftwareVersion.Minor
+        GetAppreticeVersionMinor = InvApprentice.SoftwareVersion.Minor
     End Function
 
     <CLSCompliant(False)>
@@ -185,7 +185,7 @@ Public Class ApprenticeUtil
         Try
             ' A file that is not a drawing makes the cast throw. The function then returns False,
             ' and IPic keeps its previous value.
-            oDoc = CType(CType(InvApprentice, ApprenticeServer).Open(Filename), ApprenticeServerDrawingDocument)
+            oDoc = CType(InvApprentice.Open(Filename), ApprenticeServerDrawingDocument)
             If oDoc Is Nothing Then
                 Return False
             End If
